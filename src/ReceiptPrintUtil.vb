@@ -1072,6 +1072,7 @@ Public Class ReceiptPrintUtil
         If Trim(printData.TextLine3) <> "" Then
             printData.TextLine3 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(False, isBold, isLargeFont) & printData.TextLine3
         End If
+        PrintOPOSText(prnt, printData)
     End Sub
     ''' <summary>
     ''' Cuts a parsed text so that its base row fits limitedLen columns. Text that already fits
@@ -1399,7 +1400,7 @@ Public Class ReceiptPrintUtil
         End If
         Dim codePageText As OPOSConstant.OPOSThaiText
         codePageText = ParsingThaiText.ParsingThaiTextForOPOS(printText, codePage)
-        If (Len(codePageText) > lenForPrint) Then
+        If (Len(codePageText.TextLine2) > lenForPrint) Then
             Return False
         End If
         Return True
