@@ -28,6 +28,7 @@ Class OpenCashDrawerThread
             ' another holder to release the drawer.
             myCashDrawer.ClaimDevice(1000)
             If myCashDrawer.ResultCode <> OPOS_SUCCESS Then
+                myCashDrawer.Close()
                 MessageBox.Show("Can not claim this cash drawer. Maybe other program already claim this cash drawer.", "Failed to Claim OPOS cash drawer", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 OpenResult = False
                 Exit Sub
@@ -35,6 +36,7 @@ Class OpenCashDrawerThread
             ' OPOS requires an enabled device before OpenDrawer.
             myCashDrawer.DeviceEnabled = True
         Catch ex As Exception
+            myCashDrawer.Close()
             OpenResult = False
             Exit Sub
         End Try
@@ -44,10 +46,12 @@ Class OpenCashDrawerThread
         '--------------------------------------------------------------
         Try
             myCashDrawer.OpenDrawer()
+            ' OPOS reports a failed open in ResultCode, which the cleanup below overwrites.
+            Dim openCode As Integer = myCashDrawer.ResultCode
 
             Try
-                ' Cleanup errors are swallowed and still count as opened, because the drawer
-                ' already opened. Close sits in Finally so it runs even if Release throws.
+                ' Cleanup errors are swallowed and do not change the result of the open. Close
+                ' sits in Finally so it runs even if Release throws.
                 myCashDrawer.DeviceEnabled = False
                 myCashDrawer.Release()
             Catch ex As Exception
@@ -55,8 +59,9 @@ Class OpenCashDrawerThread
                 myCashDrawer.Close()
             End Try
 
-            OpenResult = True
+            OpenResult = (openCode = OPOS_SUCCESS)
         Catch ex As Exception
+            myCashDrawer.Close()
             MsgBox("ลิ้นชักไม่สามารถเปิดได้")
             OpenResult = False
         End Try

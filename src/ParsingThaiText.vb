@@ -387,6 +387,7 @@ Module ParsingThaiText
         For ctr = 0 To Len(prntTxt) - 1
             If ctr >= Len(prntTxt) Then Exit For
             decCode = Asc(prntTxt.Chars(ctr))
+            If headLine = "" Then decCode = 0   'A leading mark has no column to sit in: write it as a base character
             newChar = prntTxt.Chars(ctr)
             Select Case decCode   'Parsing text -- pattern Text > 200 combine with ASCII next Text value
                 Case 209, 212, 213, 214, 215     'Text start for SaVa Bon , SaVa Lang , Bon , Lang.. Etc
@@ -537,6 +538,7 @@ Module ParsingThaiText
         For ctr = 0 To Len(prntTxt) - 1
             If ctr >= Len(prntTxt) Then Exit For
             decCode = Asc(prntTxt.Chars(ctr))
+            If headLine = "" Then decCode = 0   'A leading mark has no column to sit in: write it as a base character
             newChar = prntTxt.Chars(ctr)
             Select Case decCode   'Parsing text -- pattern Text > 200 combine with ASCII next Text value
                 Case 209, 212, 213, 214, 215     'Text start for SaVa Bon , SaVa Lang , Bon , Lang.. Etc
@@ -657,6 +659,7 @@ Module ParsingThaiText
         For ctr = 0 To Len(prntTxt) - 1
             If ctr >= Len(prntTxt) Then Exit For
             decCode = Asc(prntTxt.Chars(ctr))
+            If headLine = "" Then decCode = 0   'A leading mark has no column to sit in: write it as a base character
             newChar = prntTxt.Chars(ctr)
             Select Case decCode   'Parsing text -- pattern Text > 200 combine with ASCII next Text value
                 Case 209, 212, 213, 214, 215     'Text start for SaVa Bon , SaVa Lang , Bon , Lang.. Etc
@@ -776,6 +779,7 @@ Module ParsingThaiText
         For ctr = 0 To Len(prntTxt) - 1
             If ctr >= Len(prntTxt) Then Exit For
             decCode = Asc(prntTxt.Chars(ctr))
+            If headLine = "" Then decCode = 0   'A leading mark has no column to sit in: write it as a base character
             newChar = prntTxt.Chars(ctr)
             Select Case decCode   'Parsing text -- pattern Text > 200 combine with ASCII next Text value
                 Case 209, 212, 213, 214, 215     'Text start for SaVa Bon , SaVa Lang , Bon , Lang.. Etc

@@ -125,7 +125,7 @@ Public Class ReceiptPrintUtil
     'OPOS Test Case
     Public Shared Function TestText(ByVal oposPrinter As OPOSPOSPrinterClass) As Integer
         ' Prints a sample text followed by character codes 80 to 255 so the code-page output
-        ' can be checked by eye. A row is sent whenever the string length is exactly 25, and
+        ' can be checked by eye. A row is sent whenever the string length reaches 25, and
         ' whatever is left is sent at the end.
         Dim i As Integer
         Dim prntText As String = "กินนอนอยู่เป็นอะไรไปแล้วทีนี้เราเป็นอะไรกันหว่า ทำไม"
@@ -133,7 +133,7 @@ Public Class ReceiptPrintUtil
         textLines = TextArrayForMultilpleLine(5, 1, prntText)
         For i = 80 To 255
             prntText = prntText & Chr(i)
-            If Len(prntText) = 25 Then
+            If Len(prntText) >= 25 Then
                 oposPrinter.PrintNormal(PTR_S_RECEIPT, prntText & vbLf)
                 prntText = ""
             End If
@@ -323,6 +323,7 @@ Public Class ReceiptPrintUtil
                 ' A left text of 3 characters or fewer is not shortened. It is joined to the
                 ' right text with no space between them.
                 If (Len(leftPrintData.TextLine2) > 3) Then
+                    If nSpace < 2 Then nSpace = 2   ' a right text of nearly the full width leaves only ".."
                     leftPrintData.TextLine1 = Mid(leftPrintData.TextLine1, 1, nSpace - 2) & "  "
                     leftPrintData.TextLine2 = Mid(leftPrintData.TextLine2, 1, nSpace - 2) & ".."
                     leftPrintData.TextLine3 = Mid(leftPrintData.TextLine3, 1, nSpace - 2) & "  "
@@ -361,8 +362,7 @@ Public Class ReceiptPrintUtil
     End Sub
     ''' <summary>
     ''' strLeft is padded to half of RecLineChars and strRight follows it, so the right text
-    ''' starts at the middle of the row. The result is then wrapped in chunks of that half
-    ''' width.
+    ''' starts at the middle of the row. The result is then wrapped at the row width.
     ''' </summary>
     Public Shared Sub PrintLeftRightMiddle(ByVal prnt As OPOSPOSPrinterClass, _
                                             ByVal codePage As Integer, _
@@ -375,8 +375,7 @@ Public Class ReceiptPrintUtil
         Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
         Dim printData, leftPrintData, rightPrintData As OPOSConstant.OPOSThaiText
         Dim middleSpace As String = ""
-        ' The half width is used whether or not isLargeFont is set. At 42 columns, each
-        ' printed row holds at most 21 characters.
+        ' The middle is half of RecLineChars whether or not isLargeFont is set.
         lenForPrint = prnt.RecLineChars / 2     ' initial length of print space
 
         ' The names are crossed here: rightPrintData holds strLeft, and leftPrintData holds
@@ -399,8 +398,10 @@ Public Class ReceiptPrintUtil
         rightPrintData.TextLine2 = rightPrintData.TextLine2 & middleSpace & leftPrintData.TextLine2
         rightPrintData.TextLine3 = rightPrintData.TextLine3 & middleSpace & leftPrintData.TextLine3
 
-        ' The row count is the base row length divided by the half width, rounded up. For
-        ' example, 45 characters at 21 per row give 3 rows.
+        ' Rows are cut at the row width: RecLineChars, or its half in large font.
+        If Not isLargeFont Then lenForPrint = prnt.RecLineChars
+        ' The row count is the base row length divided by the row width, rounded up. For
+        ' example, 45 characters at 42 per row give 2 rows.
         noLinePrint = Len(rightPrintData.TextLine2) \ lenForPrint
         If (Len(rightPrintData.TextLine2) Mod lenForPrint) > 0 Then
             noLinePrint = noLinePrint + 1
@@ -1482,15 +1483,15 @@ Public Class ReceiptPrintUtil
         Return prntArray
     End Function
     ''' <summary>
-    ''' A positive noLine feeds that many lines with ESC|nlF. A negative value is written with
-    ''' its minus sign into an ESC|...rF command. Zero sends nothing.
+    ''' A positive noLine feeds that many lines with ESC|nlF. A negative value feeds back that
+    ''' many lines with ESC|nrF. Zero sends nothing.
     ''' </summary>
     Public Shared Sub FeedPrinterPaper(ByVal prnt As OPOSPOSPrinterClass, ByVal noLine As Integer)
         Dim prntText As String
         If noLine > 0 Then
             prntText = ControlChars.Esc + "|" & noLine & "lF" & vbLf
         ElseIf noLine < 0 Then
-            prntText = ControlChars.Esc + "|" & noLine & "rF" & vbLf
+            prntText = ControlChars.Esc + "|" & -noLine & "rF" & vbLf
         Else
             Exit Sub
         End If
@@ -1507,9 +1508,9 @@ Public Class ReceiptPrintUtil
     Public Shared Sub FeedAndCutPaper(ByVal prnt As OPOSPOSPrinterClass, ByVal noFeedLine As Integer, ByVal percentCut As Integer)
         Dim prntText As String
         If noFeedLine < 0 Then
-            prntText = ControlChars.Esc + "|" & noFeedLine & "lF"
+            prntText = ControlChars.Esc + "|" & -noFeedLine & "rF"
         ElseIf noFeedLine > 1 Then
-            prntText = ControlChars.Esc + "|" & noFeedLine & "rF"
+            prntText = ControlChars.Esc + "|" & noFeedLine & "lF"
         Else
             prntText = ""
         End If
@@ -1556,6 +1557,7 @@ Public Class ReceiptPrintUtil
         t.Name = "OpenDrawerThread"
         t.IsBackground = True
         t.Start()
+        Return True
     End Function
     ''' <summary>
     ''' Each call runs the full cycle: open the logical device, claim, enable, pulse the drawer,
@@ -1577,17 +1579,21 @@ Public Class ReceiptPrintUtil
             ' Waits up to 1000 ms for another holder to release the drawer.
             oposDrawer.ClaimDevice(1000)
             If oposDrawer.ResultCode <> OPOS_SUCCESS Then
+                oposDrawer.Close()
                 MessageBox.Show("Can not claim this cash drawer. Maybe other program already claim this cash drawer.", "Failed to Claim OPOS cash drawer", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End If
             ' OPOS requires the device to be enabled before OpenDrawer.
             oposDrawer.DeviceEnabled = True
         Catch ex As Exception
+            oposDrawer.Close()
             Return False
         End Try
         Try
             If logEnable Then ReceiptPrintUtil.WriteDataToOPOSLogTextFile("Open Cash Drawer.", "")
             oposDrawer.OpenDrawer()
+            ' OPOS reports a failed open in ResultCode, which the release below overwrites.
+            Dim openCode As Integer = oposDrawer.ResultCode
             Try
                 If logEnable Then ReceiptPrintUtil.WriteDataToOPOSLogTextFile("Disable And Release Drawer.", "")
                 oposDrawer.Release()
@@ -1601,8 +1607,9 @@ Public Class ReceiptPrintUtil
             End Try
             ' A detail of a single space writes only the separator line after the header.
             If logEnable Then ReceiptPrintUtil.WriteDataToOPOSLogTextFile("Finish Open Cash Drawer Process.", " ")
-            Return True
+            Return openCode = OPOS_SUCCESS
         Catch ex As Exception
+            oposDrawer.Close()
             MsgBox("ลิ้นชักไม่สามารถเปิดได้")
 
             Return False

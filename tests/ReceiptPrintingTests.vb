@@ -55,8 +55,8 @@ Public Class ReceiptPrintingTests
                                            ReceiptPrintUtil.PrintLeftRightMiddle(printer, 0, "Cash", "Thank you for shopping with us")
                                            ReceiptPrintUtil.PrintLeftRightMiddle(printer, 0, New String("x"c, 22), "Visa")
                                        End Sub)
-        Assert.Equal({Esc & "|NCash" & Space(17), Esc & "|NThank you for shoppin", Esc & "|Ng with us", _
-                      Esc & "|N" & New String("x"c, 21), Esc & "|Nx Visa"}, rows)
+        Assert.Equal({Esc & "|NCash" & Space(17) & "Thank you for shoppin", Esc & "|Ng with us", _
+                      Esc & "|N" & New String("x"c, 22) & " Visa"}, rows)
     End Sub
 
     <Fact>
@@ -134,8 +134,9 @@ Public Class ReceiptPrintingTests
                                            ReceiptPrintUtil.FeedAndCutPaper(printer)
                                            ReceiptPrintUtil.FeedAndCutPaper(printer, 1, 150)
                                            ReceiptPrintUtil.FeedAndCutPaper(printer, 1, 0)
+                                           ReceiptPrintUtil.FeedAndCutPaper(printer, 3, 100)
                                        End Sub)
-        Assert.Equal({Esc & "|3lF", Esc & "|100fP", Esc & "|100fP"}, rows)
+        Assert.Equal({Esc & "|3lF", Esc & "|100fP", Esc & "|100fP", Esc & "|3lF" & Esc & "|100fP"}, rows)
     End Sub
 
     <Fact>
@@ -159,8 +160,8 @@ Public Class ReceiptPrintingTests
     <Fact>
     Public Sub PrintsTheCodePageTestText()
         Dim rows As String() = Printed(Sub() ReceiptPrintUtil.TestText(printer))
-        Assert.Single(rows)
+        ' The sample text with code 80 fills the first row, then codes 81 to 255 go 25 to a row.
+        Assert.Equal(8, rows.Length)
         Assert.StartsWith("กินนอนอยู่เป็นอะไร", rows(0))
-        Assert.Contains("PQRSTUVWXYZ", rows(0))
     End Sub
 End Class

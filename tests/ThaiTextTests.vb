@@ -32,6 +32,16 @@ Public Class ThaiTextTests
     End Sub
 
     <Fact>
+    Public Sub WritesALeadingMarkAsABaseCharacterForEachCodePageSelector()
+        Dim rows As String() = Printed(Sub()
+                                           For Each selector As Integer In {1, 2, 3, 7}
+                                               ReceiptPrintUtil.PrintLeft(printer, "่ก", selector)
+                                           Next
+                                       End Sub)
+        Assert.Equal(Enumerable.Repeat(Esc & "|N่ก", 4), rows)
+    End Sub
+
+    <Fact>
     Public Sub CountsCombinedMarksAsTwoCharactersWhenSplitting()
         Const text As String = "สวัสดีครับทุกท่านที่มาร่วมงาน"
         Assert.Equal({"สวัสดีครับทุกท่", "านที่มาร่วมงา", "น"}, ReceiptPrintUtil.TextArrayForMultilpleLine(10, 1, text))
