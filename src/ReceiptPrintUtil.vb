@@ -1796,16 +1796,16 @@ Public Class ReceiptPrintUtil
 
     End Sub
     ''' <summary>
-    ''' Fixed settings: symbology 104 (the constant OPOS_E_NOSERVICE, the same number as
-    ''' PTR_BCS_EAN13 and PTR_BCS_JAN13), a height of 8 line heights, a width of two thirds of
-    ''' the receipt line width, centred, with the text printed below.
+    ''' Fixed settings: symbology EAN 13 (the same number as JAN 13), a height of 8 line
+    ''' heights, a width of two thirds of the receipt line width, centred, with the text
+    ''' printed below.
     ''' </summary>
     Public Shared Sub PrintBarCode(ByVal prnt As OPOSPOSPrinterClass, ByVal barCodeText As String)
         prnt.PrintBarCode(PTR_S_RECEIPT, barCodeText, _
-                                            OPOS_E_NOSERVICE, _
+                                            PTR_BCS_EAN13, _
                                             prnt.RecLineHeight * 8, _
                                             prnt.RecLineWidth * 2 / 3, _
-                                            PTR_BM_CENTER, _
+                                            PTR_BC_CENTER, _
                                             PTR_BC_TEXT_BELOW)
     End Sub
     ''' <summary>
@@ -1820,7 +1820,7 @@ Public Class ReceiptPrintUtil
                                symbology, _
                                height, _
                                width, _
-                               PTR_BM_CENTER, _
+                               PTR_BC_CENTER, _
                                printTextPosition)
     End Sub
 #End Region
