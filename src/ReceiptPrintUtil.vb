@@ -18,11 +18,6 @@ Public Class ReceiptPrintUtil
 
     ' Possible values for TransactionControl
     Public Const PTR_TRANSCONTROL_TRANSACTION As Integer = 11
-    ''' <summary>
-    ''' Besides their OPOS meaning, PTR_TRANSCONTROL_TRANSACTION (11) and
-    ''' PTR_TRANSCONTROL_NORMAL (12) serve in this class as column widths in the three-column
-    ''' layouts. Changing either one changes those widths.
-    ''' </summary>
     Public Const PTR_TRANSCONTROL_NORMAL As Integer = 12
 
     ' Possible values for BitmapWidth
@@ -433,8 +428,8 @@ Public Class ReceiptPrintUtil
         PrintIn3Column(prnt, codePage, strLeft, strCenter, strRight, 1, False, False, False)
     End Sub
     ''' <summary>
-    ''' The left column takes RecLineChars minus 12 (PTR_TRANSCONTROL_NORMAL), halved in large
-    ''' font. The centre text follows it without being cut, and the right text is pushed to the
+    ''' The left column takes RecLineChars minus 12, halved in large font. The centre text
+    ''' follows it without being cut, and the right text is pushed to the
     ''' end of the row. Example at 42 columns: left 30, then the centre text, then the right
     ''' text flush right.
     ''' </summary>
@@ -455,9 +450,9 @@ Public Class ReceiptPrintUtil
         If isLargeFont Then
             ' totalSpace is Single, so in large font the width can be fractional: (41 - 12) /
             ' 2 = 14.5. The later Integer assignments round it half to even.
-            totalSpace = (prnt.RecLineChars - PTR_TRANSCONTROL_NORMAL) / 2
+            totalSpace = (prnt.RecLineChars - 12) / 2
         Else
-            totalSpace = prnt.RecLineChars - PTR_TRANSCONTROL_NORMAL
+            totalSpace = prnt.RecLineChars - 12
         End If
         rightPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strLeft, codePage), " ", totalSpace)
 
@@ -501,8 +496,8 @@ Public Class ReceiptPrintUtil
 
     End Sub
     ''' <summary>
-    ''' Columns from the right: an amount column of 11 (PTR_TRANSCONTROL_TRANSACTION) with the
-    ''' amount right-aligned, a centre column of 5, or 6 when strCenter is longer than 5
+    ''' Columns from the right: an amount column of 11 with the amount right-aligned, a centre
+    ''' column of 5, or 6 when strCenter is longer than 5
     ''' characters, and a left column that takes the rest. Example at 42 columns: left 26,
     ''' centre 5, amount 11.
     ''' </summary>
@@ -519,7 +514,7 @@ Public Class ReceiptPrintUtil
         Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
         Dim printData, leftPrintData, rightPrintData, centerPrintData As OPOSConstant.OPOSThaiText
         Dim spaceText, middleSpace As String
-        Dim amountFigRegister As Integer = PTR_TRANSCONTROL_TRANSACTION
+        Dim amountFigRegister As Integer = 11
         Dim totalSpace As Integer = 5
         If isLargeFont Then
             lenForPrint = prnt.RecLineChars / 2
@@ -612,7 +607,7 @@ Public Class ReceiptPrintUtil
         Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
         Dim printData, leftPrintData, rightPrintData, centerPrintData As OPOSConstant.OPOSThaiText
         Dim spaceText, middleSpace As String
-        Dim amountFigRegister As Integer = PTR_TRANSCONTROL_TRANSACTION
+        Dim amountFigRegister As Integer = 11
         Dim totalSpace As Integer = 5
         If isLargeFont Then
             lenForPrint = prnt.RecLineChars / 2
