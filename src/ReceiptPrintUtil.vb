@@ -373,12 +373,10 @@ Public Class ReceiptPrintUtil
         ' The middle is half of RecLineChars whether or not isLargeFont is set.
         lenForPrint = prnt.RecLineChars / 2     ' initial length of print space
 
-        ' The names are crossed here: rightPrintData holds strLeft, and leftPrintData holds
-        ' strRight. leftPrintData is later reused for each wrapped chunk.
-        rightPrintData = ParsingThaiText.ParsingThaiTextForOPOS(strLeft, codePage)
-        leftPrintData = ParsingThaiText.ParsingThaiTextForOPOS(strRight, codePage)
+        leftPrintData = ParsingThaiText.ParsingThaiTextForOPOS(strLeft, codePage)
+        rightPrintData = ParsingThaiText.ParsingThaiTextForOPOS(strRight, codePage)
 
-        nSpace = lenForPrint - Len(rightPrintData.TextLine2)
+        nSpace = lenForPrint - Len(leftPrintData.TextLine2)
         ' A left text at or over the half width still gets one space, so the two texts never
         ' touch.
         If nSpace <= 0 Then
@@ -389,33 +387,33 @@ Public Class ReceiptPrintUtil
         Next
 
         ' Assign to right side
-        rightPrintData.TextLine1 = rightPrintData.TextLine1 & middleSpace & leftPrintData.TextLine1
-        rightPrintData.TextLine2 = rightPrintData.TextLine2 & middleSpace & leftPrintData.TextLine2
-        rightPrintData.TextLine3 = rightPrintData.TextLine3 & middleSpace & leftPrintData.TextLine3
+        leftPrintData.TextLine1 = leftPrintData.TextLine1 & middleSpace & rightPrintData.TextLine1
+        leftPrintData.TextLine2 = leftPrintData.TextLine2 & middleSpace & rightPrintData.TextLine2
+        leftPrintData.TextLine3 = leftPrintData.TextLine3 & middleSpace & rightPrintData.TextLine3
 
         ' Rows are cut at the row width: RecLineChars, or its half in large font.
         If Not isLargeFont Then lenForPrint = prnt.RecLineChars
         ' The row count is the base row length divided by the row width, rounded up. For
         ' example, 45 characters at 42 per row give 2 rows.
-        noLinePrint = Len(rightPrintData.TextLine2) \ lenForPrint
-        If (Len(rightPrintData.TextLine2) Mod lenForPrint) > 0 Then
+        noLinePrint = Len(leftPrintData.TextLine2) \ lenForPrint
+        If (Len(leftPrintData.TextLine2) Mod lenForPrint) > 0 Then
             noLinePrint = noLinePrint + 1
         End If
 
         For i = 0 To noLinePrint - 1
             ' All three rows are cut at the same offsets, so upper and lower text stay above
             ' and below their base characters.
-            leftPrintData.TextLine1 = Mid(rightPrintData.TextLine1, (lenForPrint * i) + 1, lenForPrint)
-            leftPrintData.TextLine2 = Mid(rightPrintData.TextLine2, (lenForPrint * i) + 1, lenForPrint)
-            leftPrintData.TextLine3 = Mid(rightPrintData.TextLine3, (lenForPrint * i) + 1, lenForPrint)
-            If Trim(leftPrintData.TextLine1) <> "" Then
-                leftPrintData.TextLine1 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(False, isBold, isLargeFont) & leftPrintData.TextLine1
+            printData.TextLine1 = Mid(leftPrintData.TextLine1, (lenForPrint * i) + 1, lenForPrint)
+            printData.TextLine2 = Mid(leftPrintData.TextLine2, (lenForPrint * i) + 1, lenForPrint)
+            printData.TextLine3 = Mid(leftPrintData.TextLine3, (lenForPrint * i) + 1, lenForPrint)
+            If Trim(printData.TextLine1) <> "" Then
+                printData.TextLine1 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(False, isBold, isLargeFont) & printData.TextLine1
             End If
-            leftPrintData.TextLine2 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(isUnderLine, isBold, isLargeFont) & leftPrintData.TextLine2
-            If Trim(leftPrintData.TextLine3) <> "" Then
-                leftPrintData.TextLine3 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(False, isBold, isLargeFont) & leftPrintData.TextLine3
+            printData.TextLine2 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(isUnderLine, isBold, isLargeFont) & printData.TextLine2
+            If Trim(printData.TextLine3) <> "" Then
+                printData.TextLine3 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(False, isBold, isLargeFont) & printData.TextLine3
             End If
-            PrintOPOSText(prnt, leftPrintData)
+            PrintOPOSText(prnt, printData)
         Next
 
     End Sub
@@ -454,20 +452,20 @@ Public Class ReceiptPrintUtil
         Else
             totalSpace = prnt.RecLineChars - 12
         End If
-        rightPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strLeft, codePage), " ", totalSpace)
+        leftPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strLeft, codePage), " ", totalSpace)
 
         prntData = ParsingThaiText.ParsingThaiTextForOPOS(strCenter, codePage)
         ' print center
-        nSpace = totalSpace - Len(rightPrintData.TextLine2)
+        nSpace = totalSpace - Len(leftPrintData.TextLine2)
         middleSpace = ""
         ' A count of zero or less leaves the gap empty because the loop runs no times. The
         ' same holds for every padding loop in this class.
         For i = 0 To nSpace - 1
             middleSpace = middleSpace & " "
         Next
-        rightPrintData.TextLine1 = rightPrintData.TextLine1 & middleSpace & prntData.TextLine1
-        rightPrintData.TextLine2 = rightPrintData.TextLine2 & middleSpace & prntData.TextLine2
-        rightPrintData.TextLine3 = rightPrintData.TextLine3 & middleSpace & prntData.TextLine3
+        leftPrintData.TextLine1 = leftPrintData.TextLine1 & middleSpace & prntData.TextLine1
+        leftPrintData.TextLine2 = leftPrintData.TextLine2 & middleSpace & prntData.TextLine2
+        leftPrintData.TextLine3 = leftPrintData.TextLine3 & middleSpace & prntData.TextLine3
         'Print Right side.
         prntData = ParsingThaiText.ParsingThaiTextForOPOS(strRight, codePage)
         If isLargeFont Then
@@ -475,14 +473,14 @@ Public Class ReceiptPrintUtil
         Else
             lenForPrint = prnt.RecLineChars
         End If
-        nSpace = lenForPrint - Len(rightPrintData.TextLine2) - Len(prntData.TextLine2)
+        nSpace = lenForPrint - Len(leftPrintData.TextLine2) - Len(prntData.TextLine2)
         middleSpace = ""
         For i = 0 To nSpace - 1
             middleSpace = middleSpace & " "
         Next
-        printData.TextLine1 = rightPrintData.TextLine1 & middleSpace & prntData.TextLine1
-        printData.TextLine2 = rightPrintData.TextLine2 & middleSpace & prntData.TextLine2
-        printData.TextLine3 = rightPrintData.TextLine3 & middleSpace & prntData.TextLine3
+        printData.TextLine1 = leftPrintData.TextLine1 & middleSpace & prntData.TextLine1
+        printData.TextLine2 = leftPrintData.TextLine2 & middleSpace & prntData.TextLine2
+        printData.TextLine3 = leftPrintData.TextLine3 & middleSpace & prntData.TextLine3
         ' cmd print output form
         If Trim(printData.TextLine1) <> "" Then
             printData.TextLine1 = ControlChars.Esc & "|N" & UnderLineAndBoldAndLargeFontCommand(False, isBold, isLargeFont) & printData.TextLine1
@@ -992,15 +990,15 @@ Public Class ReceiptPrintUtil
         ' Column 1 Print Quantity
         sLenForPrint = 0
         eLenForPrint = (1.5 * prnt.RecLineChars) \ 10
-        rightPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strValue1, codePage), " ", eLenForPrint - sLenForPrint)
-        nSpace = eLenForPrint - Len(rightPrintData.TextLine2)
+        leftPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strValue1, codePage), " ", eLenForPrint - sLenForPrint)
+        nSpace = eLenForPrint - Len(leftPrintData.TextLine2)
         middleSpace = ""
         For i = 0 To nSpace - 1
             middleSpace = middleSpace & " "
         Next
-        rightPrintData.TextLine1 = rightPrintData.TextLine1 & middleSpace
-        rightPrintData.TextLine2 = rightPrintData.TextLine2 & middleSpace
-        rightPrintData.TextLine3 = rightPrintData.TextLine3 & middleSpace
+        leftPrintData.TextLine1 = leftPrintData.TextLine1 & middleSpace
+        leftPrintData.TextLine2 = leftPrintData.TextLine2 & middleSpace
+        leftPrintData.TextLine3 = leftPrintData.TextLine3 & middleSpace
         ' Column 2 Print Name
         If Not (isForFullName) Then
             sLenForPrint = (1.5 * prnt.RecLineChars) \ 10
@@ -1011,9 +1009,9 @@ Public Class ReceiptPrintUtil
             For i = 0 To nSpace - 1
                 middleSpace = middleSpace & " "
             Next
-            centerPrintData.TextLine1 = rightPrintData.TextLine1 & centerPrintData.TextLine1 & middleSpace
-            centerPrintData.TextLine2 = rightPrintData.TextLine2 & centerPrintData.TextLine2 & middleSpace
-            centerPrintData.TextLine3 = rightPrintData.TextLine3 & centerPrintData.TextLine3 & middleSpace
+            centerPrintData.TextLine1 = leftPrintData.TextLine1 & centerPrintData.TextLine1 & middleSpace
+            centerPrintData.TextLine2 = leftPrintData.TextLine2 & centerPrintData.TextLine2 & middleSpace
+            centerPrintData.TextLine3 = leftPrintData.TextLine3 & centerPrintData.TextLine3 & middleSpace
         Else
             Dim irSLen As Integer
             irSLen = CInt((1.5 * prnt.RecLineChars) \ 10)
@@ -1025,24 +1023,24 @@ Public Class ReceiptPrintUtil
             For i = 0 To nSpace - 1
                 middleSpace = middleSpace & " "
             Next
-            centerPrintData.TextLine1 = rightPrintData.TextLine1 & centerPrintData.TextLine1 & middleSpace
-            centerPrintData.TextLine2 = rightPrintData.TextLine2 & centerPrintData.TextLine2 & middleSpace
-            centerPrintData.TextLine3 = rightPrintData.TextLine3 & centerPrintData.TextLine3 & middleSpace
+            centerPrintData.TextLine1 = leftPrintData.TextLine1 & centerPrintData.TextLine1 & middleSpace
+            centerPrintData.TextLine2 = leftPrintData.TextLine2 & centerPrintData.TextLine2 & middleSpace
+            centerPrintData.TextLine3 = leftPrintData.TextLine3 & centerPrintData.TextLine3 & middleSpace
         End If
 
         ' Column3 Print single amount
 
         sLenForPrint = (6.5 * prnt.RecLineChars) \ 10
         eLenForPrint = (prnt.RecLineChars * 8) \ 10
-        rightPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strValue2, codePage), " ", eLenForPrint - sLenForPrint)
-        nSpace = eLenForPrint - sLenForPrint - Len(rightPrintData.TextLine2)
+        prntData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strValue2, codePage), " ", eLenForPrint - sLenForPrint)
+        nSpace = eLenForPrint - sLenForPrint - Len(prntData.TextLine2)
         middleSpace = ""
         For i = 0 To nSpace - 1
             middleSpace = middleSpace & " "
         Next
-        centerPrintData.TextLine1 = centerPrintData.TextLine1 & rightPrintData.TextLine1 & middleSpace
-        centerPrintData.TextLine2 = centerPrintData.TextLine2 & rightPrintData.TextLine2 & middleSpace
-        centerPrintData.TextLine3 = centerPrintData.TextLine3 & rightPrintData.TextLine3 & middleSpace
+        centerPrintData.TextLine1 = centerPrintData.TextLine1 & prntData.TextLine1 & middleSpace
+        centerPrintData.TextLine2 = centerPrintData.TextLine2 & prntData.TextLine2 & middleSpace
+        centerPrintData.TextLine3 = centerPrintData.TextLine3 & prntData.TextLine3 & middleSpace
 
         'Column 4 Print Amount
         prntData = ParsingThaiText.ParsingThaiTextForOPOS(strValue3, codePage)
