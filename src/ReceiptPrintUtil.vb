@@ -285,7 +285,7 @@ Public Class ReceiptPrintUtil
                                     ByVal isUnderLine As Boolean, _
                                     ByVal isBold As Boolean, _
                                     ByVal isLargeFont As Boolean)
-        Dim i, nSpace, neededNoSpace, lenForPrint As Integer
+        Dim i, nSpace, lenForPrint As Integer
         Dim printData, leftPrintData, rightPrintData As OPOSConstant.OPOSThaiText
         Dim middleSpace As String = ""
         If isLargeFont Then
@@ -367,7 +367,7 @@ Public Class ReceiptPrintUtil
                                             ByVal isUnderLine As Boolean, _
                                             ByVal isBold As Boolean, _
                                             ByVal isLargeFont As Boolean)
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
+        Dim i, nSpace, lenForPrint, noLinePrint As Integer
         Dim printData, leftPrintData, rightPrintData As OPOSConstant.OPOSThaiText
         Dim middleSpace As String = ""
         ' The middle is half of RecLineChars whether or not isLargeFont is set.
@@ -441,9 +441,9 @@ Public Class ReceiptPrintUtil
                                            ByVal isBold As Boolean, _
                                            ByVal isLargeFont As Boolean)
 
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
-        Dim printData, leftPrintData, rightPrintData, prntData As OPOSConstant.OPOSThaiText
-        Dim spaceText, middleSpace As String
+        Dim i, nSpace, lenForPrint As Integer
+        Dim printData, leftPrintData, prntData As OPOSConstant.OPOSThaiText
+        Dim middleSpace As String
         Dim totalSpace As Single
         If isLargeFont Then
             ' totalSpace is Single, so in large font the width can be fractional: (41 - 12) /
@@ -509,9 +509,9 @@ Public Class ReceiptPrintUtil
                                            ByVal isBold As Boolean, _
                                            ByVal isLargeFont As Boolean)
 
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
-        Dim printData, leftPrintData, rightPrintData, centerPrintData As OPOSConstant.OPOSThaiText
-        Dim spaceText, middleSpace As String
+        Dim i, nSpace, lenForPrint As Integer
+        Dim leftPrintData, rightPrintData, centerPrintData As OPOSConstant.OPOSThaiText
+        Dim middleSpace As String
         Dim amountFigRegister As Integer = 11
         Dim totalSpace As Integer = 5
         If isLargeFont Then
@@ -602,9 +602,9 @@ Public Class ReceiptPrintUtil
                                            ByVal isBold As Boolean, _
                                            ByVal isLargeFont As Boolean)
 
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
-        Dim printData, leftPrintData, rightPrintData, centerPrintData As OPOSConstant.OPOSThaiText
-        Dim spaceText, middleSpace As String
+        Dim i, nSpace, lenForPrint As Integer
+        Dim leftPrintData, rightPrintData, centerPrintData As OPOSConstant.OPOSThaiText
+        Dim middleSpace As String
         Dim amountFigRegister As Integer = 11
         Dim totalSpace As Integer = 5
         If isLargeFont Then
@@ -689,9 +689,9 @@ Public Class ReceiptPrintUtil
                                                 ByVal isUnderLine As Boolean, _
                                                 ByVal isBold As Boolean, _
                                                 ByVal isLargeFont As Boolean)
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
-        Dim printData, leftPrintData, rightPrintData, prntData As OPOSConstant.OPOSThaiText
-        Dim spaceText, centerText, middleSpace As String
+        Dim i, nSpace, lenForPrint As Integer
+        Dim printData, leftPrintData, prntData As OPOSConstant.OPOSThaiText
+        Dim middleSpace As String
         Dim sLenForPrint, eLenForPrint As Single
         sLenForPrint = 0
         ' sLenForPrint and eLenForPrint are the start and end columns of the current column,
@@ -802,12 +802,11 @@ Public Class ReceiptPrintUtil
                                                                         ByVal isBold As Boolean, _
                                                                         ByVal isLargeFont As Boolean, _
                                                                         ByVal isForFullName As Boolean)
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
-        Dim printData, leftPrintData, centerPrintData, rightPrintData, prntData, tmpPrntData As OPOSConstant.OPOSThaiText
-        Dim spaceText, middleSpace, tmpMiddleSpace As String
+        Dim i, nSpace, lenForPrint, noLinePrint As Integer
+        Dim printData, leftPrintData, centerPrintData, prntData, tmpPrntData As OPOSConstant.OPOSThaiText
+        Dim middleSpace As String
         Dim sLenForPrint, eLenForPrint As Single
         Dim irResult, irRLength, irTmpLength, irPrntLine, irPtr1 As Integer
-        Dim strResult As String
         ' chanel spacing and print scale
         If isLargeFont Then
             lenForPrint = prnt.RecLineChars / 2
@@ -846,7 +845,7 @@ Public Class ReceiptPrintUtil
             Dim sLenMax As Integer
             ' Indent width for wrapped name rows. It equals the quantity column so that
             ' follow-on rows line up under the name.
-            sLenMax = CInt((1.5 * prnt.RecLineChars) \ 10)     ' maximim of space for prntData
+            sLenMax = (1.5 * prnt.RecLineChars) \ 10     ' maximim of space for prntData
             sLenForPrint = (1.5 * prnt.RecLineChars) \ 10     ' this column size is 1.5/10 of great space
             eLenForPrint = (6.5 * prnt.RecLineChars) \ 10      ' this column size is 6.5/10 of great space
             ' Cal lenght of prntdata
@@ -983,9 +982,9 @@ Public Class ReceiptPrintUtil
                                                                         ByVal isBold As Boolean, _
                                                                         ByVal isLargeFont As Boolean, _
                                                                         ByVal isForFullName As Boolean)
-        Dim i, nSpace, neededNoSpace, lenForPrint, noLinePrint As Integer
-        Dim printData, leftPrintData, centerPrintData, rightPrintData, prntData As OPOSConstant.OPOSThaiText
-        Dim spaceText, middleSpace As String
+        Dim i, nSpace, lenForPrint As Integer
+        Dim printData, leftPrintData, centerPrintData, prntData As OPOSConstant.OPOSThaiText
+        Dim middleSpace As String
         Dim sLenForPrint, eLenForPrint As Single
         ' Column 1 Print Quantity
         sLenForPrint = 0
@@ -1013,8 +1012,6 @@ Public Class ReceiptPrintUtil
             centerPrintData.TextLine2 = leftPrintData.TextLine2 & centerPrintData.TextLine2 & middleSpace
             centerPrintData.TextLine3 = leftPrintData.TextLine3 & centerPrintData.TextLine3 & middleSpace
         Else
-            Dim irSLen As Integer
-            irSLen = CInt((1.5 * prnt.RecLineChars) \ 10)
             sLenForPrint = (1.5 * prnt.RecLineChars) \ 10
             eLenForPrint = (6.5 * prnt.RecLineChars) \ 10
             centerPrintData = OPOSTextInWithinLen(ParsingThaiText.ParsingThaiTextForOPOS(strName, codePage), " ", eLenForPrint - sLenForPrint)
@@ -1156,7 +1153,7 @@ Public Class ReceiptPrintUtil
                                       ByVal isUnderLine As Boolean, _
                                       ByVal isBold As Boolean, _
                                       ByVal isLargeFont As Boolean)
-        Dim i, nSpace, lenOfText, noLinePrint, lenForPrint As Integer
+        Dim i, noLinePrint, lenForPrint As Integer
         If isLargeFont Then
             lenForPrint = prnt.RecLineChars / 2
         Else
@@ -1340,7 +1337,7 @@ Public Class ReceiptPrintUtil
                                 ByVal isBold As Boolean, _
                                 ByVal isLargeFont As Boolean)
         Dim i, pos As Integer
-        Dim strLeftText, strRightText, secondLine As String
+        Dim strLeftText, secondLine As String
         Dim prntData As String
         secondLine = prntText
         pos = InStr(secondLine, vbCr)
@@ -1385,8 +1382,7 @@ Public Class ReceiptPrintUtil
                                               ByVal printText As String, _
                                               ByVal isLargeFont As Boolean) As Boolean
 
-        Dim i, nSpace, noLinePrint, lenForPrint As Integer
-        Dim spaceText As String = ""
+        Dim lenForPrint As Integer
         If isLargeFont Then
             lenForPrint = prnt.RecLineChars / 2
         Else
@@ -1423,7 +1419,7 @@ Public Class ReceiptPrintUtil
     Public Shared Function TextArrayForMultilpleLine(ByVal lenPerLine As Integer, _
                                                      ByVal codePage As Integer, _
                                                      ByVal prntText As String) As String()
-        Dim i, pos As Integer
+        Dim pos As Integer
         Dim thaiData As OPOSConstant.OPOSThaiText
         Dim noThaiTextLen As Integer
         Dim noLine As Integer
@@ -1529,7 +1525,7 @@ Public Class ReceiptPrintUtil
         End If
 
         Dim prntText As String
-        prntText = ControlChars.Esc + "|" & CStr(picNo) & "B" & vbLf
+        prntText = ControlChars.Esc + "|" & picNo & "B" & vbLf
         prnt.PrintNormal(PTR_S_RECEIPT, prntText)
     End Sub
 #End Region
@@ -1634,8 +1630,6 @@ Public Class ReceiptPrintUtil
                 ' (PTR_BM_ASIS) and centred, for ESC|1B to print. A failure only shows a
                 ' warning, and the printer is still returned.
                 oposPrinter.SetBitmap(1, PTR_S_RECEIPT, imageLogoPath, PTR_BM_ASIS, PTR_BM_CENTER)
-                Dim prntResultCode As Integer
-                prntResultCode = oposPrinter.ResultCode
                 If oposPrinter.ResultCode <> OPOS_SUCCESS Then
                     Dim msg As String = ""
                     Select Case oposPrinter.ResultCode
@@ -1648,12 +1642,12 @@ Public Class ReceiptPrintUtil
                                 Case OPOS_EPTR_BADFORMAT
                                     msg = "OPOS can not open this logo file. Make sure that this logo file is less than 256 bit bitmap file."
                                 Case Else
-                                    msg = "Error while try to open logo image. Error Extended Code = " & CStr(oposPrinter.ResultCodeExtended)
+                                    msg = "Error while try to open logo image. Error Extended Code = " & oposPrinter.ResultCodeExtended
                             End Select
                         Case Else
-                            msg = "Error while try to open logo image. Error Code = " & CStr(oposPrinter.ResultCode)
+                            msg = "Error while try to open logo image. Error Code = " & oposPrinter.ResultCode
                     End Select
-                    MessageBox.Show(msg, "Error.(" & CStr(oposPrinter.ResultCode) & ")", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    MessageBox.Show(msg, "Error.(" & oposPrinter.ResultCode & ")", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
@@ -1672,10 +1666,6 @@ Public Class ReceiptPrintUtil
 
         Try
             OPOSPrinter.Claim(1000)
-            Dim resultCode As Integer
-            Dim resultCodeExtended As Integer
-            resultCode = OPOSPrinter.ResultCode
-            resultCodeExtended = OPOSPrinter.ResultCodeExtended
             If OPOSPrinter.ResultCode <> OPOS_SUCCESS Then
                 If showErrorMessage = True Then
                     MessageBox.Show("Can not claim this printer. Maybe other program already claim this printer.", "Failed to Claim OPOS Printer", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1825,7 +1815,6 @@ Public Class ReceiptPrintUtil
     ''' </summary>
     Private Shared Function WriteDataToOPOSLogTextFile(ByVal logHeader As String, ByVal logDetail As String) As Boolean
         Dim fileName As String
-        Dim slash As String = Path.DirectorySeparatorChar
         fileName = "OPOSLog_" & Format$(Now, "ddMMyyyy") & ".txt"
         fileName = Application.StartupPath & Path.DirectorySeparatorChar & "Log" & Path.DirectorySeparatorChar & fileName
         Dim objWriterStream As FileStream
